@@ -304,7 +304,7 @@ Grava_MDB:
 
                 If valida_integridade_enviado Then
                     If System.IO.File.Exists(Dir_Envia & ArquivoEnviado.Name) Then
-                        arquivo_tamanho = System.IO.FileLen(Dir_Envia & ArquivoEnviado.Name)
+                        arquivo_tamanho = FileLen(Dir_Envia & ArquivoEnviado.Name)
                     End If
 
                     ' arquivo_tamanho is the local file length in bytes, read just before the
@@ -340,7 +340,7 @@ Grava_MDB_Cliente:
 
                     If valida_integridade_enviado Then
                         If System.IO.File.Exists(Dir_Envia & ArquivoEnviado.Name) Then
-                            arquivo_tamanho = System.IO.FileLen(Dir_Envia & ArquivoEnviado.Name)
+                            arquivo_tamanho = FileLen(Dir_Envia & ArquivoEnviado.Name)
                         End If
 
                         If OpenInternet.ValidaFileOK(OpenFuncao.ConfigEnderecoFTP, OpenFuncao.ConfigUsuarioFTP, OpenFuncao.ConfigPaswordFTP, Licenca_DiretorioSite & "/" & OpenFuncao.Config_Caixa_Subdiretorio_FTP, ArquivoEnviado.Name, arquivo_tamanho, "") Then
@@ -371,7 +371,7 @@ Grava_MDB_2:
 
                     If valida_integridade_enviado Then
                         If System.IO.File.Exists(Dir_Envia & ArquivoEnviado.Name) Then
-                            arquivo_tamanho = System.IO.FileLen(Dir_Envia & ArquivoEnviado.Name)
+                            arquivo_tamanho = FileLen(Dir_Envia & ArquivoEnviado.Name)
                         End If
 
                         If OpenInternet.ValidaFileOK(OpenFuncao.ConfigEnderecoFTP, OpenFuncao.ConfigUsuarioFTP, OpenFuncao.ConfigPaswordFTP, Licenca_DiretorioSite & "/" & "2FTP", ArquivoEnviado.Name, arquivo_tamanho, "") Then
@@ -400,7 +400,7 @@ Grava_MDB_2_sub:
 
                     If valida_integridade_enviado Then
                         If System.IO.File.Exists(Dir_Envia & ArquivoEnviado.Name) Then
-                            arquivo_tamanho = System.IO.FileLen(Dir_Envia & ArquivoEnviado.Name)
+                            arquivo_tamanho = FileLen(Dir_Envia & ArquivoEnviado.Name)
                         End If
 
                         If OpenInternet.ValidaFileOK(OpenFuncao.ConfigEnderecoFTP, OpenFuncao.ConfigUsuarioFTP, OpenFuncao.ConfigPaswordFTP, Licenca_DiretorioSite & "/" & "2FTP" & "/" & OpenFuncao.Config_Caixa_Subdiretorio_FTP, ArquivoEnviado.Name, arquivo_tamanho, "") Then
@@ -429,7 +429,7 @@ Grava_MDB_3:
 
                     If valida_integridade_enviado Then
                         If System.IO.File.Exists(Dir_Envia & ArquivoEnviado.Name) Then
-                            arquivo_tamanho = System.IO.FileLen(Dir_Envia & ArquivoEnviado.Name)
+                            arquivo_tamanho = FileLen(Dir_Envia & ArquivoEnviado.Name)
                         End If
 
                         If OpenInternet.ValidaFileOK(OpenFuncao.ConfigEnderecoFTP, OpenFuncao.ConfigUsuarioFTP, OpenFuncao.ConfigPaswordFTP, Licenca_DiretorioSite & "/" & "3FTP", ArquivoEnviado.Name, arquivo_tamanho, "") Then
@@ -459,7 +459,7 @@ Grava_MDB_3_sub:
 
                     If valida_integridade_enviado Then
                         If System.IO.File.Exists(Dir_Envia & ArquivoEnviado.Name) Then
-                            arquivo_tamanho = System.IO.FileLen(Dir_Envia & ArquivoEnviado.Name)
+                            arquivo_tamanho = FileLen(Dir_Envia & ArquivoEnviado.Name)
                         End If
 
                         If OpenInternet.ValidaFileOK(OpenFuncao.ConfigEnderecoFTP, OpenFuncao.ConfigUsuarioFTP, OpenFuncao.ConfigPaswordFTP, Licenca_DiretorioSite & "/" & "3FTP" & "/" & OpenFuncao.Config_Caixa_Subdiretorio_FTP, ArquivoEnviado.Name, arquivo_tamanho, "") Then

@@ -45,6 +45,17 @@ Public Class FtpTests
     End Sub
 
     <Fact>
+    Public Sub ValidaFileOKComparaOTamanhoNoServidor()
+        Prepara()
+        NoServidor("lojas/A.zip=abc")
+        Dim host = LeDadoArquivoIni("Geral", "Endereco FTP", "", C(OpenFuncao.arqConfig))
+        Dim internet As New ClassesMisterChefNet.ClassesInternet
+        Assert.True(internet.ValidaFileOK(host, "caixa", "caixa", "lojas", "A.zip", "3", ""))
+        Assert.False(internet.ValidaFileOK(host, "caixa", "caixa", "lojas", "A.zip", "4", ""))
+        Assert.False(internet.ValidaFileOK(host, "caixa", "caixa", "lojas", "B.zip", "3", ""))
+    End Sub
+
+    <Fact>
     Public Sub ReenviaOFechamentoSolicitado()
         Prepara()
         NoServidor("lojas/12/Solicitacao/3/LJ0012CX003A.txt=45" & vbCrLf, "lojas/12/Solicitacao/3/LJ0012CX003B.txt=46" & vbCrLf)

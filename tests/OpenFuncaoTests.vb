@@ -15,6 +15,7 @@ Public Class OpenFuncaoTests
         Assert.Equal("x", LeDadoArquivoIni("Geral", "Weekly", "x", arquivo))
         Assert.Equal("x", LeDadoArquivoIni("Outra", "Endereco FTP", "x", arquivo))
         Assert.Equal("x", LeDadoArquivoIni("Geral", "Endereco FTP", "x", arquivo & ".falta"))
+        IO.File.Delete(arquivo)
     End Sub
 
     <Fact>

@@ -56,7 +56,6 @@ Namespace Global.ClassesMisterChefNet
                 Next
             Catch ex As Exception
             End Try
-            If Mensagem <> "" Then OpenFuncao.MontaMsgBox(Mensagem, 2, OpenFuncao.paf_nome)
             Return False
         End Function
 
@@ -65,26 +64,25 @@ Namespace Global.ClassesMisterChefNet
         ''' through, also when there was nothing to fetch; False on a failure.
         ''' </summary>
         Public Function DownloadFileFTP(ByVal PastaLocal As String, ByVal Pasta As String, ByVal Host As String, ByVal Usuario As String, ByVal Senha As String, ByVal Padrao As String, ByVal MostraErro As Boolean, ByVal Sobrescreve As Boolean, ByVal ApagaRemoto As Boolean) As Boolean
-            Return BaixaArquivosFTP(PastaLocal, Pasta, Host, Usuario, Senha, Padrao, MostraErro, Sobrescreve, ApagaRemoto) >= 0
+            Return BaixaArquivosFTP(PastaLocal, Pasta, Host, Usuario, Senha, Padrao, MostraErro, ApagaRemoto) >= 0
         End Function
 
         ''' <summary>The same download as DownloadFileFTP; True only when it fetched a file.</summary>
         Public Function SiteDownloadGenerico(ByVal Host As String, ByVal Usuario As String, ByVal Senha As String, ByVal Pasta As String, ByVal PastaLocal As String, ByVal Padrao As String, ByVal MostraErro As Boolean, ByVal Sobrescreve As Boolean, ByVal ApagaRemoto As Boolean) As Boolean
-            Return BaixaArquivosFTP(PastaLocal, Pasta, Host, Usuario, Senha, Padrao, MostraErro, Sobrescreve, ApagaRemoto) > 0
+            Return BaixaArquivosFTP(PastaLocal, Pasta, Host, Usuario, Senha, Padrao, MostraErro, ApagaRemoto) > 0
         End Function
 
         ''' <summary>
-        ''' The number of files fetched, or -1 on a failure. An existing local file is kept unless
-        ''' Sobrescreve; with ApagaRemoto each fetched file is removed from the server once stored.
+        ''' The number of files fetched, or -1 on a failure. An existing local file is overwritten;
+        ''' with ApagaRemoto each fetched file is removed from the server once stored.
         ''' </summary>
-        Private Function BaixaArquivosFTP(ByVal PastaLocal As String, ByVal Pasta As String, ByVal Host As String, ByVal Usuario As String, ByVal Senha As String, ByVal Padrao As String, ByVal MostraErro As Boolean, ByVal Sobrescreve As Boolean, ByVal ApagaRemoto As Boolean) As Integer
+        Private Function BaixaArquivosFTP(ByVal PastaLocal As String, ByVal Pasta As String, ByVal Host As String, ByVal Usuario As String, ByVal Senha As String, ByVal Padrao As String, ByVal MostraErro As Boolean, ByVal ApagaRemoto As Boolean) As Integer
             Try
                 Dim baixados As Integer = 0
                 For Each nome As String In Split(LeRespostaFTP(PedidoFTP(Host, Usuario, Senha, Pasta, Net.WebRequestMethods.Ftp.ListDirectory)), vbLf)
                     nome = nome.Trim()
                     nome = nome.Substring(nome.LastIndexOf("/"c) + 1)
                     If nome = "" OrElse Not LCase(nome) Like LCase(Padrao) Then Continue For
-                    If IO.File.Exists(PastaLocal & nome) AndAlso Not Sobrescreve Then Continue For
                     Using resposta As Net.WebResponse = PedidoFTP(Host, Usuario, Senha, Pasta & "/" & nome, Net.WebRequestMethods.Ftp.DownloadFile).GetResponse(), destino As New IO.FileStream(PastaLocal & nome, IO.FileMode.Create)
                         resposta.GetResponseStream().CopyTo(destino)
                     End Using

@@ -183,7 +183,7 @@ Public Module OpenFuncao
     Public Function CaixaXMLEnviadoInsert(ByVal Conexao As String, ByVal Data As Object, ByVal Weekly As Boolean, ByVal Loja As Object) As Boolean
         Try
             Using comando As Common.DbCommand = CriaComando(Conexao, "INSERT INTO [Caixa XML Enviado] ([Data], [Weekly], [Loja]) VALUES (@Data, @Weekly, @Loja)")
-                AdicionaParametro(comando, "@Data", CDate(Data).Date).DbType = DbType.Date
+                AdicionaParametro(comando, "@Data", CDate(Data).Date)
                 AdicionaParametro(comando, "@Weekly", Weekly)
                 AdicionaParametro(comando, "@Loja", CInt(Loja))
                 comando.ExecuteNonQuery()
@@ -208,11 +208,10 @@ Public Module OpenFuncao
         Return comando
     End Function
 
-    Private Function AdicionaParametro(ByVal Comando As Common.DbCommand, ByVal Nome As String, ByVal Valor As Object) As Common.DbParameter
+    Private Sub AdicionaParametro(ByVal Comando As Common.DbCommand, ByVal Nome As String, ByVal Valor As Object)
         Dim parametro As Common.DbParameter = Comando.CreateParameter()
         parametro.ParameterName = Nome
         parametro.Value = Valor
         Comando.Parameters.Add(parametro)
-        Return parametro
-    End Function
+    End Sub
 End Module

@@ -1017,7 +1017,7 @@ next_arquivo:
             End Select
 
             If AjustaData(CDate(Now)) < AjustaData(dtEDCSale_Start) Then
-                dtEDCSale_Start = CDate(CDate(dtEDCSale_Start).AddDays(7))
+                dtEDCSale_Start = CDate(CDate(dtEDCSale_Start).AddDays(-7))
             End If
 
             If OpenFuncao.ProcuraCampoBD1("Data", OpenFuncao.ConexaoDados, "SELECT MAX([Data]) 'Data' FROM [Caixa XML Enviado] WHERE Loja = " & OpenFuncao.ConfigLoja & " AND [Weekly] = 1", False) = False Then

@@ -78,6 +78,17 @@ Public Class XmlTests
     End Sub
 
     <Fact>
+    Public Sub CorteDepoisDeHojeVoltaUmaSemana()
+        ' Weekly=7 puts the cut-off after today on every weekday but Sunday; it must come out as with offset 0.
+        Prepara("Weekly=7")
+        Enviado(Hoje.AddDays(-1), 0)
+        Enviado(Corte.AddDays(-7), 1)
+        Assert.Equal("", Roda("Timer1_Tick", ""))
+        Assert.Equal({AjustaData(Corte.AddDays(-1)) & "-Weekly.xml"}, IO.Directory.GetFiles(IO.Path.Combine(XmlRaiz, "Grupo1/12"), "*-Weekly.xml").Select(Function(f) IO.Path.GetFileName(f)))
+        Assert.Equal(String.Join(",", {-7, 0}.Select(Function(d) AjustaData(Corte.AddDays(d)))), Registros(1))
+    End Sub
+
+    <Fact>
     Public Sub RelatorioRecusadoNaoERegistradoEOMarcadorFica()
         Prepara("Password=errada")
         Enviado(Hoje.AddDays(-2), 0)

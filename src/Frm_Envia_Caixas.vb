@@ -316,7 +316,7 @@ Grava_MDB:
                         ' size check fails (Controle_Envia 0 to 3 retry, 4 gives up). After that
                         ' the file is treated as sent: the copies run and it is moved to Enviados.
                         If Controle_Envia > 3 Then
-                            GoTo escreveCLiente
+                            GoTo escreve_cliente
                         Else
                             Controle_Envia = Controle_Envia + 1
                             GoTo Grava_MDB

@@ -589,39 +589,39 @@ next_envia:
         OpenFuncao.RotinaErro = "ColunaDataSetAdd"
 
         Try
-            Dim theColunmStoreNumber As New DataColumn
-            theColunmStoreNumber.ColumnName = Coluna
+            Dim theColumn As New DataColumn
+            theColumn.ColumnName = Coluna
 
             ' Tipo codes: 1 Decimal, 2 String, 4 Int16, 5 DateTime, 6 Double. Any value not listed
             ' leaves the DataColumn at its default type, String.
             Select Case Tipo
                 Case 1
 
-                    theColunmStoreNumber.DataType = System.Type.GetType("System.Decimal")
+                    theColumn.DataType = System.Type.GetType("System.Decimal")
 
                 Case 2
 
-                    theColunmStoreNumber.DataType = System.Type.GetType("System.String")
+                    theColumn.DataType = System.Type.GetType("System.String")
 
                 Case 3
 
-                    theColunmStoreNumber.DataType = System.Type.GetType("system.Boolean")
+                    theColumn.DataType = System.Type.GetType("system.Boolean")
 
                 Case 4
 
-                    theColunmStoreNumber.DataType = System.Type.GetType("System.Int16")
+                    theColumn.DataType = System.Type.GetType("System.Int16")
 
                 Case 5
 
-                    theColunmStoreNumber.DataType = System.Type.GetType("System.DateTime")
+                    theColumn.DataType = System.Type.GetType("System.DateTime")
 
                 Case 6
 
-                    theColunmStoreNumber.DataType = System.Type.GetType("System.Double")
+                    theColumn.DataType = System.Type.GetType("System.Double")
 
             End Select
 
-            Table.Columns.Add(theColunmStoreNumber)
+            Table.Columns.Add(theColumn)
             ColunaDataSetADD = True
 
         Catch ex As Exception

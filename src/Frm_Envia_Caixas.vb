@@ -654,7 +654,7 @@ next_envia:
             rowARQUIVO("TotalSales") = TotalSales
             ' SalesTaxAmount arrives as a percentage, the INI "TaxAmount" rate, and is stored as
             ' an amount. Example: TotalSales 1500 with rate 7.5 gives 1500 * 0.075 = 112.5.
-            rowARQUIVO("SalesTaxAmount") = TotalSales * CDec(SalesTaxAmount / 100)
+            rowARQUIVO("SalesTaxAmount") = TotalSales * (SalesTaxAmount / 100)
             rowARQUIVO("GCIssuence") = GCIssuence
             rowARQUIVO("HouseChargeAmount") = HouseChargeAmount
             rowARQUIVO("UnpaidAmount") = UnpaidAmount
@@ -719,9 +719,9 @@ next_envia:
             If OpenFuncao.Retorno1 = "" Then
                 ' CDate of Now.ToShortDateString drops the time of day, so these comparisons are
                 ' by date only.
-                dtEDCSale_Start = CDate(DateAdd(DateInterval.Day, -1, CDate(Now.ToShortDateString)))
+                dtEDCSale_Start = DateAdd(DateInterval.Day, -1, CDate(Now.ToShortDateString))
             ElseIf CDate(OpenFuncao.Retorno1) <> DateAdd(DateInterval.Day, -1, CDate(Now.ToShortDateString)) Then
-                dtEDCSale_Start = CDate(CDate(OpenFuncao.Retorno1).AddDays(1))
+                dtEDCSale_Start = CDate(OpenFuncao.Retorno1).AddDays(1)
             Else
                 CaixaTextoDayXML = True
                 Exit Function
@@ -889,7 +889,7 @@ next_envia:
                 Dim AverageTicketAmount As Decimal
                 ' Example: 1500 over 40 sales gives 37.5. If either value is zero the average is
                 ' 0, which also avoids dividing by zero.
-                If CDbl2(TotalSales) <> 0 And CDbl2(NoOfSales) <> 0 Then
+                If TotalSales <> 0 And NoOfSales <> 0 Then
                     AverageTicketAmount = CDec(TotalSales / NoOfSales)
                 Else
                     AverageTicketAmount = Decimal.Zero
@@ -916,7 +916,7 @@ next_envia:
                 ' becomes the starting day of the next run.
                 If OpenFuncao.CaixaXMLEnviadoInsert(OpenFuncao.ConexaoDados, dtEDCSale_Start, False, OpenFuncao.ConfigLoja) Then
 
-                    dtEDCSale_Start = CDate(CDate(dtEDCSale_Start).AddDays(1))
+                    dtEDCSale_Start = CDate(dtEDCSale_Start).AddDays(1)
 
                 Else
                     CaixaTextoDayXML = False
@@ -1001,23 +1001,23 @@ next_arquivo:
             ' past Monday.
             Select Case Now.DayOfWeek
                 Case DayOfWeek.Sunday
-                    dtEDCSale_Start = CDate(Now)
+                    dtEDCSale_Start = Now
                 Case DayOfWeek.Monday
-                    dtEDCSale_Start = CDate(DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 1, Now))
+                    dtEDCSale_Start = DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 1, Now)
                 Case DayOfWeek.Tuesday
-                    dtEDCSale_Start = CDate(DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 2, Now))
+                    dtEDCSale_Start = DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 2, Now)
                 Case DayOfWeek.Wednesday
-                    dtEDCSale_Start = CDate(DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 3, Now))
+                    dtEDCSale_Start = DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 3, Now)
                 Case DayOfWeek.Thursday
-                    dtEDCSale_Start = CDate(DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 4, Now))
+                    dtEDCSale_Start = DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 4, Now)
                 Case DayOfWeek.Friday
-                    dtEDCSale_Start = CDate(DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 5, Now))
+                    dtEDCSale_Start = DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 5, Now)
                 Case DayOfWeek.Saturday
-                    dtEDCSale_Start = CDate(DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 6, Now))
+                    dtEDCSale_Start = DateAdd(DateInterval.Day, CDbl(dtEDCSale_Start) - 6, Now)
             End Select
 
-            If AjustaData(CDate(Now)) < AjustaData(dtEDCSale_Start) Then
-                dtEDCSale_Start = CDate(CDate(dtEDCSale_Start).AddDays(-7))
+            If AjustaData(Now) < AjustaData(dtEDCSale_Start) Then
+                dtEDCSale_Start = CDate(dtEDCSale_Start).AddDays(-7)
             End If
 
             If OpenFuncao.ProcuraCampoBD1("Data", OpenFuncao.ConexaoDados, "SELECT MAX([Data]) 'Data' FROM [Caixa XML Enviado] WHERE Loja = " & OpenFuncao.ConfigLoja & " AND [Weekly] = 1", False) = False Then
@@ -1032,7 +1032,7 @@ next_arquivo:
             If OpenFuncao.Retorno1 = "" Then
                 dtEDCSale_End = dtEDCSale_Start
             Else
-                dtEDCSale_End = CDate(CDate(OpenFuncao.Retorno1).AddDays(7))
+                dtEDCSale_End = CDate(OpenFuncao.Retorno1).AddDays(7)
             End If
 
             Dim Contador As Integer
@@ -1040,7 +1040,7 @@ next_arquivo:
             Dim Qnt_Semanas As Integer
             ' Number of weeks, used only for the progress bar. Example: End 14 days before the
             ' cut-off gives 14 / 7 + 1 = 3, matching the three passes of the loop.
-            Qnt_Semanas = CDbl(CDbl(DateDiff(DateInterval.Day, CDate(dtEDCSale_End), CDate(dtEDCSale_Start)) / 7) + 1)
+            Qnt_Semanas = DateDiff(DateInterval.Day, CDate(dtEDCSale_End), CDate(dtEDCSale_Start)) / 7 + 1
             Dim UserName, Password As String
             UserName = OpenFuncao.LeDadoArquivoIni("Envio XML", "UserName", "Store0000", "C:\Ms\Misterchefnet\Misterchefnet.ini")
             Password = OpenFuncao.LeDadoArquivoIni("Envio XML", "Password", "<password>", "C:\Ms\Misterchefnet\Misterchefnet.ini")
@@ -1088,8 +1088,8 @@ next_arquivo:
             Dim dia_fim, dia_inicio As String
             ' A week runs from dia_inicio = End minus 7 to dia_fim = End minus 1; its file name
             ' and record use End, the day after the week.
-            dia_inicio = CDate(CDate(dtEDCSale_End).AddDays(-7))
-            dia_fim = CDate(CDate(dtEDCSale_End).AddDays(-1))
+            dia_inicio = CDate(dtEDCSale_End).AddDays(-7)
+            dia_fim = CDate(dtEDCSale_End).AddDays(-1)
 
             ' Weeks are sent only while their last day lies before the cut-off, so a week still in
             ' progress is never sent.
@@ -1257,14 +1257,14 @@ next_arquivo:
 
                     Dim AverageTicketAmount As Decimal
 
-                    If CDbl2(TotalSales) <> 0 And CDbl2(NoOfSales) <> 0 Then
+                    If TotalSales <> 0 And NoOfSales <> 0 Then
                         AverageTicketAmount = TotalSales / NoOfSales
                     Else
                         AverageTicketAmount = Decimal.Zero
                     End If
 
                     If ColunaValorADD2(ReportingDate, NoOfSales, TotalSales, SalesTaxAmount, GCIssuence, HouseChargeAmount, UnpaidAmount, CashTotalAmount, CheckTotalAmount, CCTotalAmount, GCTotalAmount, DCTotalAmount, RefundedAdjustmentAmount, CCVisaAmount, CCMasterAmount, CCAMEXAmount, CCDiscoverAmount, CCSoloMaestroAmount, NoOfVoids, VoidedAmount, AverageTicketAmount) = True Then
-                        dia_atual = CDate(CDate(dia_atual).AddDays(1))
+                        dia_atual = CDate(dia_atual).AddDays(1)
                     Else
                         CaixaTextoWeeklyXML = False
                         Exit Function
@@ -1307,7 +1307,7 @@ next_arquivo:
                 ' it, and dtEDCSale_End advances only after that insert. A failure therefore
                 ' leaves the same week as the next one to send.
                 If OpenFuncao.CaixaXMLEnviadoInsert(OpenFuncao.ConexaoDados, dtEDCSale_End, True, OpenFuncao.ConfigLoja) Then
-                    dtEDCSale_End = CDate(CDate(dtEDCSale_End).AddDays(7))
+                    dtEDCSale_End = CDate(dtEDCSale_End).AddDays(7)
                 Else
                     CaixaTextoWeeklyXML = False
                     Exit Function
@@ -1315,12 +1315,12 @@ next_arquivo:
 next_arquivo:
                 Try
                     ' Window recomputed from the advanced End for the next pass.
-                    dia_inicio = CDate(CDate(dtEDCSale_End).AddDays(-7))
+                    dia_inicio = CDate(dtEDCSale_End).AddDays(-7)
                 Catch ex As Exception
 
                 End Try
                 Try
-                    dia_fim = CDate(CDate(dtEDCSale_End).AddDays(-1))
+                    dia_fim = CDate(dtEDCSale_End).AddDays(-1)
                 Catch ex As Exception
 
                 End Try
@@ -1409,7 +1409,7 @@ next_arquivo:
             rowARQUIVO("NoOfSales") = NoOfSales
             rowARQUIVO("TotalSales") = TotalSales
             ' Same percentage-to-amount conversion as in ColunaValorADD: 1500 at 7.5 gives 112.5.
-            rowARQUIVO("SalesTaxAmount") = TotalSales * CDec(SalesTaxAmount / 100)
+            rowARQUIVO("SalesTaxAmount") = TotalSales * (SalesTaxAmount / 100)
             rowARQUIVO("GCIssuence") = GCIssuence
             rowARQUIVO("HouseChargeAmount") = HouseChargeAmount
             rowARQUIVO("UnpaidAmount") = UnpaidAmount

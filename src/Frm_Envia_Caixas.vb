@@ -185,7 +185,7 @@ Public Class Frm_Envia_Caixas
                         ' When the closing is not in the database the request file is not moved,
                         ' so it is handled again on a later run.
                         If OpenFuncao.Retorno1 = Nothing Then
-                            MsgBox("A central solicitou o reenvio do fechamento nº " & OpenFuncao.CDbl2(Verifica) & " do caixa " & OpenFuncao.CaixaNumero & " e o mesmo não foi encontrado. Entre em contato com seu representante !", 48, OpenFuncao.paf_nome)
+                            MsgBox("A central solicitou o reenvio do fechamento nº " & OpenFuncao.CDbl2(Verifica) & " do caixa " & OpenFuncao.CaixaNumero & " e o mesmo não foi encontrado. Entre em contato com seu representante !", MsgBoxStyle.Exclamation, OpenFuncao.paf_nome)
 
                         Else
                             ' The zip name is tried first with the store padded to 4 digits, then
@@ -213,7 +213,7 @@ next_arquivo:
                                 ' After both widths miss, the user is told and GoTo next_move
                                 ' skips the moves below, so the request file stays where it is.
                                 If ok2 = True Then
-                                    MsgBox("A central solicitou o reenvio do arquivo " & NomeArquivo & " e o mesmo não foi encontrado. Entre em contato com seu representante !", 48, OpenFuncao.paf_nome)
+                                    MsgBox("A central solicitou o reenvio do arquivo " & NomeArquivo & " e o mesmo não foi encontrado. Entre em contato com seu representante !", MsgBoxStyle.Exclamation, OpenFuncao.paf_nome)
                                     GoTo next_move
                                 Else
                                     ok2 = True
@@ -813,7 +813,7 @@ next_envia:
                 Comando += vbTab & "[Data Caixa] = " & OpenFuncao.crtData(dtEDCSale_Start) & " AND [Loja] = " & OpenFuncao.ConfigLoja & " AND [Composição] = 0"
 
                 If OpenFuncao.ProcuraCampoBD1("NoOfSales", OpenFuncao.ConexaoDados, Comando, OpenFuncao.TemWEB) = False Then
-                    MsgBox("Erro ao calcular NoOfSales !", 16, OpenFuncao.paf_nome)
+                    MsgBox("Erro ao calcular NoOfSales !", MsgBoxStyle.Critical, OpenFuncao.paf_nome)
                     Exit Function
                 End If
 
@@ -838,7 +838,7 @@ next_envia:
                 Comando += vbTab & "R.[Data Caixa]"
 
                 If OpenFuncao.ProcuraCampoBD1("TotalSales", OpenFuncao.ConexaoDados, Comando, OpenFuncao.TemWEB) = False Then
-                    MsgBox("Erro ao calcular TotalSales !", 16, OpenFuncao.paf_nome)
+                    MsgBox("Erro ao calcular TotalSales !", MsgBoxStyle.Critical, OpenFuncao.paf_nome)
                     Exit Function
                 End If
 
@@ -1187,7 +1187,7 @@ next_arquivo:
                     Comando += vbTab & "[Data Caixa] = " & OpenFuncao.crtData(dia_atual) & " AND [Loja] = " & OpenFuncao.ConfigLoja & " AND [Composição] = 0"
 
                     If OpenFuncao.ProcuraCampoBD1("NoOfSales", OpenFuncao.ConexaoDados, Comando, OpenFuncao.TemWEB) = False Then
-                        MsgBox("Erro ao calcular NoOfSales !", 16, OpenFuncao.paf_nome)
+                        MsgBox("Erro ao calcular NoOfSales !", MsgBoxStyle.Critical, OpenFuncao.paf_nome)
                         Exit Function
                     End If
 
@@ -1209,7 +1209,7 @@ next_arquivo:
                     Comando += vbTab & "R.[Data Caixa]"
 
                     If OpenFuncao.ProcuraCampoBD1("TotalSales", OpenFuncao.ConexaoDados, Comando, OpenFuncao.TemWEB) = False Then
-                        MsgBox("Erro ao calcular TotalSales !", 16, OpenFuncao.paf_nome)
+                        MsgBox("Erro ao calcular TotalSales !", MsgBoxStyle.Critical, OpenFuncao.paf_nome)
                         Exit Function
                     End If
 

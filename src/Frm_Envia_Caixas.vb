@@ -935,11 +935,7 @@ next_arquivo:
                     System.IO.File.Copy(arquivo, "C:\Ms\MisterChefNet\Dados\XML\Enviados\" & Mid(arquivo, 30, 26)) '30 na estava correta
                 End If
 
-                If Contador = 0 Then
-                    Contador = Contador + 1
-                Else
-                    Contador = Contador + 1
-                End If
+                Contador = Contador + 1
 
                 If System.IO.File.Exists(arquivo) Then
                     System.IO.File.Delete(arquivo)
@@ -1269,11 +1265,7 @@ next_arquivo:
                         CaixaTextoWeeklyXML = False
                         Exit Function
                     End If
-                    If Contador = 0 Then
-                        Contador = Contador + 1
-                    Else
-                        Contador = Contador + 1
-                    End If
+                    Contador = Contador + 1
 
                     Try
                         ' Contador counts days across all weeks. Example: 3 weeks, after day 10,

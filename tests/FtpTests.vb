@@ -1,4 +1,4 @@
-''' <summary>Jobs 3, 4, 7 and 8: a pass of the form's own handlers against the central FTP server.</summary>
+''' <summary>The resend, the upload and the two FTP buttons: a pass of the form's own handlers against the central FTP server.</summary>
 Public Class FtpTests
     Private ReadOnly Fechamentos As String = C("C:\Ms\MisterChefNet\Dados\Fechamentos\")
 

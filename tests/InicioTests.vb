@@ -1,4 +1,4 @@
-''' <summary>Job 1: the start, through the form's own constructor and Load.</summary>
+''' <summary>The start, through the form's own constructor and Load.</summary>
 Public Class InicioTests
     <Fact>
     Public Sub LicencaRecusadaEncerraAntesDeQualquerEtapa()

@@ -1,4 +1,4 @@
-''' <summary>Job 2, the configuration check, and the rules of OpenFuncao that the jobs rest on.</summary>
+''' <summary>The configuration check and the rules of OpenFuncao that the program rests on.</summary>
 Public Class OpenFuncaoTests
     <Fact>
     Public Sub SemArquivoDeConfiguracaoOPassoPara()

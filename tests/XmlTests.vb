@@ -1,4 +1,4 @@
-''' <summary>Jobs 5, 6 and 9: the XML sales reports sent to the franchise web service stand-in.</summary>
+''' <summary>The daily and weekly XML sales reports and the XML button, sent to the franchise web service stand-in.</summary>
 Public Class XmlTests
     Private ReadOnly Hoje As Date = Today
     ''' <summary>The weekly cut-off with the sample's Weekly offset 0: the most recent Sunday.</summary>
